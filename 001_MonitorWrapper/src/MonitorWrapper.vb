@@ -5,7 +5,7 @@ Public Class MonitorWrapper
         RC_SUCCESS = 0
         RC_NOSERVICE = -1
         RC_SERVICESTOPPED = -2
-        RC_SERVICECOMMANDFAIL = -1
+        RC_SERVICECOMMANDFAIL = -3
     End Enum
     ''' <summary>
     ''' Windows accepts custom service commands only from 128 to 255, since lower codes are reserved

@@ -20,19 +20,19 @@ Public Class frmSecurityControl
     End Sub
 
     Private Sub btnOpenGateA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenGateA.Click
-		SendMonitorCommand(MonitorCode.GateAOpen)
+		SendMonitorCommand(MonitorCode.MON_GATE_A_OPEN)
     End Sub
 
     Private Sub btnOpenGateB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenGateB.Click
-		SendMonitorCommand(MonitorCode.GateBOpen)
+		SendMonitorCommand(MonitorCode.MON_GATE_B_OPEN)
 	End Sub
 
 	Private Sub btnFireAlarmZoneA_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFireAlarmZoneA.Click
-		SendMonitorCommand(MonitorCode.FireAlarmZoneA)
+		SendMonitorCommand(MonitorCode.MON_FIREALARM_A)
 	End Sub
 
 	Private Sub btnSprinklerZoneA_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSprinklerZoneA.Click
-		SendMonitorCommand(MonitorCode.SprinklerZoneA)
+		SendMonitorCommand(MonitorCode.MON_SPRINKLER_A)
 	End Sub
 
 #Region " Special Methods - Stops/Starts Service "
@@ -99,11 +99,11 @@ Public Class frmSecurityControl
 	Private Sub SendMonitorCommand(ByVal cmd As MonitorCode)
 		Dim rc As MonitorRC = CType(MonitorThis(cmd), MonitorRC)
 		Select Case rc
-			Case MonitorRC.MonitorNotInstalled
+			Case MonitorRC.RC_NOSERVICE
 				MessageBox.Show("AppMonitor Service Not Found")
-			Case MonitorRC.NotRunning
+			Case MonitorRC.RC_SERVICESTOPPED
 				MessageBox.Show("Unable to Send Command - Service Stopped")
-			Case MonitorRC.Ok
+			Case MonitorRC.RC_SUCCESS
 		End Select
 	End Sub
 
