@@ -113,6 +113,7 @@ Public Module ServiceControlManager
                         CallHandler(service, "OnContinue")
                         strStatus = "Running"
                     Case 4
+                        ' Interrogate: the reply is the status.
                     Case 128 To 255
                         CallHandler(service, "OnCustomCommand", iCode)
                     Case Else
