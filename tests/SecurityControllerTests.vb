@@ -8,7 +8,6 @@ Public Class SecurityControllerTests
         Dim strLog As String = "\Monitor.txt"
         Dim iSeen As Integer = If(File.Exists(strLog), File.ReadAllLines(strLog).Length, 0)
         StandIn.Reset()
-        StandIn.InstallAppMonitor()
 
         Dim frm As New frmSecurityControl()
         Dim iMessageBoxes As Integer = 0
@@ -25,6 +24,12 @@ Public Class SecurityControllerTests
         frm.Show()
         closer.Start()
         Try
+            ' With nothing installed, each service button says so.
+            click("btnStartService")
+            click("btnStopService")
+            Assert.Equal(2, iMessageBoxes)
+
+            StandIn.InstallAppMonitor()
             click("btnStartService")
             Assert.Equal(ServiceControllerStatus.Running, sc.Status)
             For Each strButton As String In {"btnOpenGateA", "btnOpenGateB", "btnFireAlarmZoneA", "btnSprinklerZoneA"}
@@ -32,10 +37,10 @@ Public Class SecurityControllerTests
             Next
             click("btnStopService")
             Assert.Equal(ServiceControllerStatus.Stopped, sc.Status)
-            Assert.Equal(2, iMessageBoxes)
+            Assert.Equal(4, iMessageBoxes)
 
             click("btnOpenGateA")
-            Assert.Equal(3, iMessageBoxes)
+            Assert.Equal(5, iMessageBoxes)
         Finally
             closer.Dispose()
             frm.Close()

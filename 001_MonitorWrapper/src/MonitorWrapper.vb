@@ -24,7 +24,7 @@ Public Class MonitorWrapper
     Private Shared _strMonitorServiceName As String = "AppMonitor"
 
     Public Shared Function MonitorThis(ByVal iCode As MonitorCode)
-        Dim MS As ServiceController
+        Dim MS As ServiceController = Nothing
 
         Try
             MS = New ServiceController(_strMonitorServiceName, _strMachineName)
@@ -36,10 +36,12 @@ Public Class MonitorWrapper
             ' Now we need to check to see if the service is running.
             If MS.Status <> ServiceControllerStatus.Running Then
                 ' service isn't started.... return.
+                MS.Close()
                 Return MonitorRC.RC_SERVICESTOPPED
             End If
         Catch ex As Exception
             ' Likely the service doesn't exist.
+            If MS IsNot Nothing Then MS.Close()
             Return MonitorRC.RC_NOSERVICE
         End Try
 
@@ -51,6 +53,8 @@ Public Class MonitorWrapper
             Return MonitorRC.RC_SUCCESS
         Catch
             Return MonitorRC.RC_SERVICECOMMANDFAIL
+        Finally
+            MS.Close()
         End Try
 
     End Function

@@ -100,8 +100,11 @@ Public Class AppMonitorService
         Else
             sw = File.CreateText(strLogDest)
         End If
-        sw.WriteLine(strMsg)
-        sw.Close()
+        Try
+            sw.WriteLine(strMsg)
+        Finally
+            sw.Close()
+        End Try
     End Sub
 
 End Class

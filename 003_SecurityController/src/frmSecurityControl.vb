@@ -45,7 +45,12 @@ Public Class frmSecurityControl
 			MessageBox.Show("Could Not Find AppMonitor Service On This Machine")
 			Return
 		End If
-		serviceStatus = sc.Status
+		Try
+			serviceStatus = sc.Status
+		Catch ex As InvalidOperationException
+			MessageBox.Show("Could Not Find AppMonitor Service On This Machine")
+			Return
+		End Try
 		' Only a Stopped service is started; pending or paused states fall to the Else message.
 		If serviceStatus = ServiceControllerStatus.Stopped Then
 			Try
@@ -71,7 +76,12 @@ Public Class frmSecurityControl
 			MessageBox.Show("Could Not Find AppMonitor Service On This Machine")
 			Return
 		End If
-		serviceStatus = sc.Status
+		Try
+			serviceStatus = sc.Status
+		Catch ex As InvalidOperationException
+			MessageBox.Show("Could Not Find AppMonitor Service On This Machine")
+			Return
+		End Try
 		' Only a Running service is stopped; pending or paused states fall to the Else message.
 		If serviceStatus = ServiceControllerStatus.Running Then
 			Try

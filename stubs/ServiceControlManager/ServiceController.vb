@@ -67,6 +67,12 @@ Namespace System.ServiceProcess
         End Sub
 
         ''' <summary>
+        ''' Each control code opens and closes its own connection, so nothing is held to release.
+        ''' </summary>
+        Public Sub Close()
+        End Sub
+
+        ''' <summary>
         ''' Sends one control code to the running host and returns its reply, or Nothing when no host answers.
         ''' </summary>
         Private Function Ask(ByVal iCode As Integer) As String
