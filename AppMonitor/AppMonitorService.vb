@@ -51,7 +51,7 @@ Public Class AppMonitorService
             strLogDest = "\Monitor.txt"
         Else
             ' Only the first start argument is used; any others are ignored.
-            strLogDest = args(0).ToString 'Get log destination
+            strLogDest = args(0) 'Get log destination
         End If
 
         ' Now.ToString follows the current culture, so the timestamp format depends on the
