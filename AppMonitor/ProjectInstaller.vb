@@ -20,7 +20,7 @@ Imports System.Configuration.Install
     'Installer overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
-            If Not (components) Is Nothing Then
+            If Not (components Is Nothing) Then
                 components.Dispose()
             End If
         End If
